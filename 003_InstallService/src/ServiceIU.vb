@@ -60,14 +60,15 @@ Public Class ServiceIU
 
         Dim installed As Boolean = False
         Try
-            Dim sc As New ServiceController("DBxtra Schedule Service")
+            Using sc As New ServiceController("DBxtra Schedule Service")
 
-            ' The constructor does not look the service up; reading ServiceName does, and throws
-            ' if no service by that name or display name exists. Any exception here, including
-            ' access denied, counts as not installed.
-            Dim serv As String = sc.ServiceName
+                ' The constructor does not look the service up; reading ServiceName does, and throws
+                ' if no service by that name or display name exists. Any exception here, including
+                ' access denied, counts as not installed.
+                Dim serv As String = sc.ServiceName
 
-            Return True
+                Return True
+            End Using
 
         Catch ex As Exception
 
