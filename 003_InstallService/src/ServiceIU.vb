@@ -8,7 +8,7 @@ Public Class ServiceIU
 
     Dim instance As ManagedInstallerClass
 
-    Private Sub Button1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdINstall.Click
+    Private Sub cmdInstall_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdINstall.Click
         Dim arg() As String
 
         Try
