@@ -6,8 +6,6 @@ Imports System.Security.Principal
 
 Public Class ServiceIU
 
-    Dim instance As ManagedInstallerClass
-
     Private Sub cmdInstall_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdINstall.Click
         Dim arg() As String
 
@@ -58,7 +56,6 @@ Public Class ServiceIU
 
     Function InstalledService() As Boolean
 
-        Dim installed As Boolean = False
         Try
             Using sc As New ServiceController("DBxtra Schedule Service")
 
