@@ -4,6 +4,6 @@ namespace DevExpress.Web.ASPxThemes {
     /// Public subclass that only exposes the base provider; adds no behaviour.
     /// </summary>
     public class ThemesProviderEx : ThemesProvider {
-        public ThemesProviderEx() : base() { }
+        public ThemesProviderEx() { }
     }
 }
